@@ -167,7 +167,7 @@ namespace EvreMex
         /// </summary>
         public void Dispose()
         {
-            Finalize();
+            typeof(object).GetMethod("Finalize", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(this, null);
             GC.SuppressFinalize(this);
         }
 
@@ -538,6 +538,7 @@ namespace EvreMex
         public virtual extern void ShowTargetDlg();
         [MethodImpl(MethodImplOptions.InternalCall)]
         public virtual extern void SetLanguage([MarshalAs(UnmanagedType.BStr), In]string Language);
+        public virtual extern event _ITotalStationUIEvents_UpdateEventHandler Update;
         /// <summary>
         /// Explicit implementations for the IGenericDeviceUI interface slots. They map to the same
         /// COM methods as the public members above.

@@ -6,8 +6,9 @@ using System.Diagnostics;
 
 namespace Brimeto.Ssi.NewBrimetoFunctions
 {
-    class pelritoUtils
+    public class pelritoUtils
     {
+        public const double radtodeg = 180.0 / Math.PI;
 
         public class StnDetails
         {
@@ -230,6 +231,16 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
 
 
  
+        public static void pauseForSecs(double dSecs)
+        {
+            DateTime dtEnd = DateTime.Now.AddSeconds(dSecs);
+            while (DateTime.Now < dtEnd)
+            {
+                System.Windows.Forms.Application.DoEvents();
+                System.Threading.Thread.Sleep(10);
+            }
+        }
+
         public static string GetMyDocsFolder()
         {
             try { return Environment.GetFolderPath(Environment.SpecialFolder.Personal); }
