@@ -8,7 +8,7 @@ Public Class Form1
     Const BUFFER_SIZE As Integer = 1024
     Dim _bLiveView As Boolean = False
     Dim _sLoadedImage As String = ""
-    Dim _sURL As String = "http://10.0.0.1:10000/sony/camera"
+    Dim _sURL As String = System.Configuration.ConfigurationManager.AppSettings("cameraAddress") & "/sony/camera"
     Dim _sLatestLiveFile As String = ""
     Dim _bDisplayNext As Boolean
     Dim _bFirstGo As Boolean = True
@@ -390,8 +390,7 @@ Public Class Form1
             'something went wrong
             Exit Sub
         End If
-        _sLoadedImage = sSaveFile
-        picPreview.Image = New Bitmap(sSaveFile)
+        DisplayPreviewImage(sSaveFile)
     End Sub
     Private Sub DisplayPreviewImage(ByVal sFile As String)
         Try
@@ -491,7 +490,7 @@ Public Class Form1
         If response.Contains("result") Then
             'get url
             Dim iStart As Integer = response.IndexOf("[")
-            Dim iStop As Integer = response.IndexOf("]")
+            Dim iStop As Integer = response.IndexOf("""]")
             If iStart > 0 And iStop > 0 Then
                 iStart = iStart + 2
                 iStop = iStop

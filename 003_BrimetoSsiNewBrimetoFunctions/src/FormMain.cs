@@ -866,17 +866,17 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
 
             string sBuff  = System.IO.File.ReadAllText(sFile);
             
-            LoadSingleStation(ref _Stn1, pelritoUtils.ExtractJSONfield("Stn1", sBuff), pelritoUtils.ExtractJSONfield("Ih1", sBuff));
+            LoadSingleStation(ref _Stn1, pelritoUtils.ExtractJSONfield("\"Stn1\"", sBuff), pelritoUtils.ExtractJSONfield("\"Ih1\"", sBuff));
             lblStn1ID.Text = _Stn1.sID;
             lblStn1Ih.Text = _Stn1.Ih.ToString("0.000");
 
-            LoadSingleStation(ref _Stn2, pelritoUtils.ExtractJSONfield("Stn2", sBuff), pelritoUtils.ExtractJSONfield("Ih2", sBuff));
+            LoadSingleStation(ref _Stn2, pelritoUtils.ExtractJSONfield("\"Stn2\"", sBuff), pelritoUtils.ExtractJSONfield("\"Ih2\"", sBuff));
             lblStn2ID.Text = _Stn2.sID;
             lblStn2Ih.Text = _Stn2.Ih.ToString("0.000");
             // This keeps the occupied height out of UpdateTSpanel during setup, because heights
             // there are only added when positive.
             _stnOcc.Ih = -999.9;
-            _stnOcc.sID = pelritoUtils.ExtractJSONfield("NewStn", sBuff);
+            _stnOcc.sID = pelritoUtils.ExtractJSONfield("\"NewStn\"", sBuff);
             lblNewStn.Text = _stnOcc.sID;
 
 
@@ -1028,7 +1028,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
         /// </summary>
         void RestartApp(string sArg)
         {
-            string s1 = Assembly.GetExecutingAssembly().GetName().CodeBase;
+            string s1 = Assembly.GetExecutingAssembly().Location;
             pelritoUtils.StartNewApp(s1, sArg, false);
             Close();
         }
