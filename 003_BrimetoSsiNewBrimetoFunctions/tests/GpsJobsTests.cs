@@ -1,7 +1,6 @@
 using System;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Windows.Forms;
 using Brimeto.Ssi.Components.Controls.Connection;
 using Brimeto.Ssi.Core;
@@ -27,15 +26,9 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
             run.Start("/GPS");
             Assert.True(run.WaitFor(() => run.Messages.Count > 0, 5));
             var receiver = (SimulatedReceiver)new SpsGnssDriver().CreateSensor();
-            typeof(FormMain).GetField("_sensor", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(run.Form, receiver);
-            receiver.ConnectionStateChanged += (sender, e) => run.Call("SensorOnConnectionStateChanged", sender, e);
+            run.HandIn(receiver);
             receiver.Position = new GeodeticCoordinates(-33.8688 * Degree, 151.2093 * Degree, 42.125);
             return receiver;
-        }
-
-        private static string Log(ProgramRun run)
-        {
-            return run.Control<RichTextBox>("richTextBoxLog").Text;
         }
 
         [Fact]
@@ -73,7 +66,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 run.WaitFor(() => false, 0.5);
                 Assert.Equal(2, dialogs);
                 Assert.Equal(new[] { "Driver Load Completed", "Sensor Connected!", "Sensor Connected!", "Sensor Disconnected", "Sensor Disconnected", "GPS Disconnection Compelete" },
-                    Log(run).Split('\n').Where(line => line != "").Select(line => line.Substring(line.IndexOf("] ") + 2)));
+                    run.Log.Split('\n').Where(line => line != "").Select(line => line.Substring(line.IndexOf("] ") + 2)));
             }
         }
 
@@ -89,7 +82,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 File.WriteAllText(ComsFile, "unread");
 
                 run.Control<Button>("btnStartTracking").PerformClick();
-                Assert.True(run.WaitFor(() => Log(run).Contains("Autonomous = -33.86880000,151.20930000"), 3));
+                Assert.True(run.WaitFor(() => run.Log.Contains("Autonomous = -33.86880000,151.20930000"), 3));
                 Assert.Equal("unread", File.ReadAllText(ComsFile));
                 Assert.Equal(new[] { "-33.86880000", "151.20930000", "42.125m" },
                     new[] { "lblBigLat", "lblBigLng", "lblBigAlt" }.Select(name => run.Control<Label>(name).Text));
@@ -102,7 +95,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 File.Delete(ComsFile);
                 Assert.True(run.WaitFor(() => File.Exists(ComsFile), 3));
                 Assert.Matches(@"^\$TPGPS,0,1,.*,0\.00000000,0\.00000000,0\.000,0\.000,0\.000,0\.000,999\.000$", File.ReadAllText(ComsFile));
-                Assert.Contains("No Position", Log(run));
+                Assert.Contains("No Position", run.Log);
             }
         }
 

@@ -70,6 +70,21 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
         }
 
         /// <summary>
+        /// Gives the sensor to FormMain where ImportDriver would have: its sensor field and its
+        /// ConnectionStateChanged subscription.
+        /// </summary>
+        public void HandIn(ISensor sensor)
+        {
+            typeof(FormMain).GetField("_sensor", BindingFlags.Instance | BindingFlags.NonPublic).SetValue(Form, sensor);
+            sensor.ConnectionStateChanged += (sender, e) => Call("SensorOnConnectionStateChanged", sender, e);
+        }
+
+        public string Log
+        {
+            get { return Control<RichTextBox>("richTextBoxLog").Text; }
+        }
+
+        /// <summary>
         /// Runs the program's messages until the condition holds or the time is up.
         /// </summary>
         public bool WaitFor(Func<bool> condition, double seconds)

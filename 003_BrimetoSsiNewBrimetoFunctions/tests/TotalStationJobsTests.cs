@@ -32,8 +32,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
             {
                 if (text.StartsWith("No valid ISV licence"))
                 {
-                    typeof(FormMain).GetField("_sensor", Private).SetValue(run.Form, station);
-                    station.ConnectionStateChanged += (sender, e) => run.Call("SensorOnConnectionStateChanged", sender, e);
+                    run.HandIn(station);
                 }
                 return DialogResult.Yes;
             };
@@ -123,9 +122,9 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
 
         private static void Measure(ProgramRun run, string opener = "buttonInstrument")
         {
-            var measured = Regex.Matches(Log(run), "STD: ").Count;
+            var measured = Regex.Matches(run.Log, "STD: ").Count;
             Use(run, "buttonMeasure", opener);
-            Assert.True(run.WaitFor(() => Regex.Matches(Log(run), "STD: ").Count > measured, 5));
+            Assert.True(run.WaitFor(() => Regex.Matches(run.Log, "STD: ").Count > measured, 5));
         }
 
         private static void PointAt(MockTotalStation station, double horizontalAngle, double verticalAngle)
@@ -133,11 +132,6 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
             var turnTo = (ITurnToParameterAngle)station.CreateTurnToParameter(TurnToParameterType.Angle);
             turnTo.Angles = new SphericalAngles(horizontalAngle, verticalAngle);
             station.TurnTo(turnTo);
-        }
-
-        private static string Log(ProgramRun run)
-        {
-            return run.Control<RichTextBox>("richTextBoxLog").Text;
         }
 
         private static string[] Panel(ProgramRun run)
@@ -168,7 +162,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 }
                 Assert.False(reconnected);
                 Assert.False(run.Control<Button>("buttonInstrument").Enabled);
-                Assert.Matches("Sensor Disconnected\n.* TS Disconnection Compelete\n$", Log(run).Replace(Environment.NewLine, "\n"));
+                Assert.Matches("Sensor Disconnected\n.* TS Disconnection Compelete\n$", run.Log.Replace(Environment.NewLine, "\n"));
             }
         }
 
@@ -192,7 +186,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                     new[] { "28.647890", "90.000000", "100.000m" },
                     new[] { "1047.943", "2087.758", "51.500" },
                 }, shown);
-                Assert.Contains("STD: HA: 0.0000°, VA: 90.0000°, SD: 100.000 m", Log(run));
+                Assert.Contains("STD: HA: 0.0000°, VA: 90.0000°, SD: 100.000 m", run.Log);
                 Assert.Equal("$TPTS,1047.943,2087.758,51.500", File.ReadAllText(ComsFile));
             }
         }
@@ -205,7 +199,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 Connect(run).SlopeDistance = 0;
                 Measure(run);
                 Assert.Equal(new[] { "0.000000", "90.000000", "0.000m" }, Panel(run));
-                Assert.Contains("STD: HA: 0.0000°, VA: 90.0000°\n", Log(run).Replace(Environment.NewLine, "\n"));
+                Assert.Contains("STD: HA: 0.0000°, VA: 90.0000°\n", run.Log.Replace(Environment.NewLine, "\n"));
             }
         }
 
@@ -217,16 +211,16 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 Connect(run).SlopeDistance = 10;
                 var status = run.Control<Label>("labelTrkStd");
                 Use(run, "checkBoxTrack");
-                Assert.True(run.WaitFor(() => Regex.Matches(Log(run), "TRK: HA: 0.0000°, VA: 90.0000°, SD: 10.000 m").Count >= 3, 5));
+                Assert.True(run.WaitFor(() => Regex.Matches(run.Log, "TRK: HA: 0.0000°, VA: 90.0000°, SD: 10.000 m").Count >= 3, 5));
                 Assert.Equal("T", status.Text);
                 Assert.Equal("10.000m", Panel(run)[2]);
                 Assert.Equal("$TPTS,0.000,10.000,0.000", File.ReadAllText(ComsFile));
 
                 Use(run, "checkBoxTrack");
                 Assert.True(run.WaitFor(() => status.Text == "S", 5));
-                var log = Log(run);
+                var log = run.Log;
                 run.WaitFor(() => false, 0.5);
-                Assert.Equal(log, Log(run));
+                Assert.Equal(log, run.Log);
             }
         }
 
@@ -364,12 +358,12 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                     Use(run, "buttonTrackingWindow");
                 }
                 Assert.Equal(new[] { "5.7296° 97.4028°", "True of 420", "Start" }, seen);
-                var log = Log(run);
+                var log = run.Log;
                 Assert.Matches("Begin TRK WND\n(.*TRK: .*\n)+.*End TRK WND", log.Replace(Environment.NewLine, "\n"));
                 var turned = station.GetIdleAngles();
                 run.WaitFor(() => false, 0.5);
                 Assert.Equal(turned, station.GetIdleAngles());
-                Assert.Equal(log, Log(run));
+                Assert.Equal(log, run.Log);
             }
         }
 
