@@ -162,6 +162,44 @@ namespace EvreMex
         }
 
         /// <summary>
+        /// Unadvises every sink still advised and releases the connection point, as the last remove
+        /// does. A failure on the way is passed over, so the other sinks are still unadvised.
+        /// </summary>
+        ~_ITotalStationUIEvents_EventProvider()
+        {
+            System.Threading.Monitor.Enter(this);
+            try
+            {
+                if (m_ConnectionPoint != null)
+                {
+                    foreach (_ITotalStationUIEvents_SinkHelper pSink in m_aEventSinkHelpers)
+                    {
+                        try
+                        {
+                            m_ConnectionPoint.Unadvise(pSink.m_dwCookie);
+                        }
+                        catch (Exception)
+                        {
+                        }
+                    }
+                    try
+                    {
+                        System.Runtime.InteropServices.Marshal.ReleaseComObject(m_ConnectionPoint);
+                    }
+                    catch (Exception)
+                    {
+                    }
+                    m_ConnectionPoint = null;
+                    m_aEventSinkHelpers = null;
+                }
+            }
+            finally
+            {
+                System.Threading.Monitor.Exit(this);
+            }
+        }
+
+        /// <summary>
         /// Suppressing finalization after the explicit call stops the same cleanup from running a
         /// second time on the finalizer thread.
         /// </summary>

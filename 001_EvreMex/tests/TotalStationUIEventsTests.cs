@@ -91,5 +91,21 @@ namespace EvreMex.Tests
             Assert.Equal(1, first);
             Assert.Equal(2, second);
         }
+
+        [Fact]
+        public void DisposeUnadvisesEverySinkAndNoHandlerIsCalledAfter()
+        {
+            var server = new Server();
+            var events = new _ITotalStationUIEvents_EventProvider(server);
+            int calls = 0;
+            events.Update += (ref TotalStationUIUpdate data) => calls++;
+            events.Update += (ref TotalStationUIUpdate data) => calls++;
+
+            events.Dispose();
+
+            Assert.Equal(new[] { 101, 102 }, server.Unadvised);
+            server.Fire(TotalStationUIEvents.TSUI_StationBufferEvent, "");
+            Assert.Equal(0, calls);
+        }
     }
 }
