@@ -245,7 +245,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.AutoSize = true;
-            this.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink;
+            this.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowOnly;
             this.CancelButton = this.buttonCancel;
             this.ClientSize = new System.Drawing.Size(416, 351);
             this.Controls.Add(this.panelPrism);

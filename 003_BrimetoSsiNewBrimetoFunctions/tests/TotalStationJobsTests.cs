@@ -273,6 +273,25 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
         }
 
         [Fact]
+        public void SearchCancelledInTheProgressWindowStopsWithoutAnError()
+        {
+            using (var run = new ProgramRun())
+            {
+                Connect(run);
+                var messages = run.Messages.Count;
+                using (Next("FormSearchParameter", dialog => dialog.DialogResult = DialogResult.OK))
+                using (Next("FormProgress", progress => progress.DialogResult = DialogResult.Cancel))
+                using (Next("FormBrimetoFunctions", functions => Find<Button>(functions, "buttonSearch").PerformClick()))
+                {
+                    run.Control<Button>("buttonInstrument").PerformClick();
+                }
+                run.WaitFor(() => false, 1);
+                Assert.Equal(messages, run.Messages.Count);
+                Assert.False(run.Control<Label>("labelLocked").Visible);
+            }
+        }
+
+        [Fact]
         public void JoystickTurnsTheInstrumentWhileADirectionIsHeld()
         {
             using (var run = new ProgramRun())
@@ -383,10 +402,12 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
             {
                 Connect(run);
                 var targets = Find<ListView>(TargetList(run), "listViewTargets");
+                var okOnScreen = false;
                 using (Next("FormTargetList", list => Find<ToolStrip>(list, "toolStrip").Items["toolStripButtonNewTarget"].PerformClick()))
                 using (Next("FormTargetType", type =>
                 {
                     Find<RadioButton>(type, "radioButtonDirectReflex").Checked = true;
+                    okOnScreen = type.ClientRectangle.Contains(Find<Button>(type, "buttonOK").Bounds);
                     Find<Button>(type, "buttonOK").PerformClick();
                 }))
                 using (Next("FormTargetSettings", settings => settings.DialogResult = DialogResult.OK))
@@ -421,6 +442,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 {
                     run.Control<Button>("buttonTarget").PerformClick();
                 }
+                Assert.True(okOnScreen);
                 Assert.False(deleteActive);
                 Assert.False(run.Control<Label>("labelDR").Visible);
                 Assert.Equal("7", run.Control<Label>("labelID").Text);

@@ -236,7 +236,7 @@ namespace Brimeto.Ssi.Driver.MockTotalStation
 
         public IAsyncResult BeginCancelSearch(AsyncCallback callback)
         {
-            return Run(() => _searchCancelled = true, callback);
+            return Run(() => { _searchCancelled = true; }, callback);
         }
 
         public void EndCancelSearch(IAsyncResult asyncResult)
