@@ -7,7 +7,6 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
 {
     public class FormMainTests
     {
-        private static readonly string ComsFile = ProgramRun.File("temp/Precision.coms");
 
         [Theory]
         [InlineData("/TS", @"^\$TPTS,-1\.000,-1\.000,-1\.000$")]
@@ -17,8 +16,8 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
             using (var run = new ProgramRun())
             {
                 run.Start(mode);
-                Assert.True(run.WaitFor(() => File.Exists(ComsFile), 10));
-                Assert.Matches(line, File.ReadAllText(ComsFile));
+                Assert.True(run.WaitFor(() => File.Exists(ProgramRun.ComsFile), 10));
+                Assert.Matches(line, File.ReadAllText(ProgramRun.ComsFile));
             }
         }
 
@@ -27,10 +26,10 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
         {
             using (var run = new ProgramRun())
             {
-                File.WriteAllText(ComsFile, "unread");
+                File.WriteAllText(ProgramRun.ComsFile, "unread");
                 run.Start("/GPS");
                 run.WaitFor(() => false, 7);
-                Assert.Equal("unread", File.ReadAllText(ComsFile));
+                Assert.Equal("unread", File.ReadAllText(ProgramRun.ComsFile));
             }
         }
 

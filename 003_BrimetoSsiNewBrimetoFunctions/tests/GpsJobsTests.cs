@@ -14,7 +14,6 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
     public class GpsJobsTests
     {
         private const double Degree = Math.PI / 180;
-        private static readonly string ComsFile = ProgramRun.File("temp/Precision.coms");
 
         /// <summary>
         /// Starts GPS mode with "SPS GPS" chosen; once the driver load has met the licence refusal,
@@ -79,22 +78,22 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 receiver.Satellites = 12;
                 receiver.Hdop = 0.9;
                 receiver.HorizontalPrecision = 0.015;
-                File.WriteAllText(ComsFile, "unread");
+                File.WriteAllText(ProgramRun.ComsFile, "unread");
 
                 run.Control<Button>("btnStartTracking").PerformClick();
                 Assert.True(run.WaitFor(() => run.Log.Contains("Autonomous = -33.86880000,151.20930000"), 3));
-                Assert.Equal("unread", File.ReadAllText(ComsFile));
+                Assert.Equal("unread", File.ReadAllText(ProgramRun.ComsFile));
                 Assert.Equal(new[] { "-33.86880000", "151.20930000", "42.125m" },
                     new[] { "lblBigLat", "lblBigLng", "lblBigAlt" }.Select(name => run.Control<Label>(name).Text));
 
-                File.Delete(ComsFile);
-                Assert.True(run.WaitFor(() => File.Exists(ComsFile), 3));
-                Assert.Matches(@"^\$TPGPS,1,12,\d\d.\d\d.\d{4} \d\d:\d\d:\d\d,-33\.86880000,151\.20930000,42\.125,0\.000,0\.000,0\.900,0\.015$", File.ReadAllText(ComsFile));
+                File.Delete(ProgramRun.ComsFile);
+                Assert.True(run.WaitFor(() => File.Exists(ProgramRun.ComsFile), 3));
+                Assert.Matches(@"^\$TPGPS,1,12,\d\d.\d\d.\d{4} \d\d:\d\d:\d\d,-33\.86880000,151\.20930000,42\.125,0\.000,0\.000,0\.900,0\.015$", File.ReadAllText(ProgramRun.ComsFile));
 
                 receiver.Position = null;
-                File.Delete(ComsFile);
-                Assert.True(run.WaitFor(() => File.Exists(ComsFile), 3));
-                Assert.Matches(@"^\$TPGPS,0,1,.*,0\.00000000,0\.00000000,0\.000,0\.000,0\.000,0\.000,999\.000$", File.ReadAllText(ComsFile));
+                File.Delete(ProgramRun.ComsFile);
+                Assert.True(run.WaitFor(() => File.Exists(ProgramRun.ComsFile), 3));
+                Assert.Matches(@"^\$TPGPS,0,1,.*,0\.00000000,0\.00000000,0\.000,0\.000,0\.000,0\.000,999\.000$", File.ReadAllText(ProgramRun.ComsFile));
                 Assert.Contains("No Position", run.Log);
             }
         }
@@ -109,8 +108,8 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
             {
                 StartBehindTheLicence(run).SolutionType = solutionType;
                 run.Control<Button>("btnStartTracking").PerformClick();
-                Assert.True(run.WaitFor(() => File.Exists(ComsFile), 3));
-                Assert.StartsWith(line, File.ReadAllText(ComsFile));
+                Assert.True(run.WaitFor(() => File.Exists(ProgramRun.ComsFile), 3));
+                Assert.StartsWith(line, File.ReadAllText(ProgramRun.ComsFile));
             }
         }
 

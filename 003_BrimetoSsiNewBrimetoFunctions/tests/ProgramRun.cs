@@ -49,6 +49,11 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
             return Path.Combine("K-matic", name);
         }
 
+        /// <summary>
+        /// The exchange file through which the program hands each reading on.
+        /// </summary>
+        public static readonly string ComsFile = File("temp/Precision.coms");
+
         public FormMain Start(string arg)
         {
             Form = new FormMain(arg);

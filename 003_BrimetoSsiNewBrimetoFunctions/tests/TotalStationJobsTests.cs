@@ -17,7 +17,6 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
     {
         private const double Tau = 2 * Math.PI;
         private const BindingFlags Private = BindingFlags.Instance | BindingFlags.NonPublic;
-        private static readonly string ComsFile = ProgramRun.File("temp/Precision.coms");
 
         /// <summary>
         /// Starts TS mode with the simulator chosen. LoadTSdriver meets the licence refusal; there
@@ -187,7 +186,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                     new[] { "1047.943", "2087.758", "51.500" },
                 }, shown);
                 Assert.Contains("STD: HA: 0.0000°, VA: 90.0000°, SD: 100.000 m", run.Log);
-                Assert.Equal("$TPTS,1047.943,2087.758,51.500", File.ReadAllText(ComsFile));
+                Assert.Equal("$TPTS,1047.943,2087.758,51.500", File.ReadAllText(ProgramRun.ComsFile));
             }
         }
 
@@ -214,7 +213,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 Assert.True(run.WaitFor(() => Regex.Matches(run.Log, "TRK: HA: 0.0000°, VA: 90.0000°, SD: 10.000 m").Count >= 3, 5));
                 Assert.Equal("T", status.Text);
                 Assert.Equal("10.000m", Panel(run)[2]);
-                Assert.Equal("$TPTS,0.000,10.000,0.000", File.ReadAllText(ComsFile));
+                Assert.Equal("$TPTS,0.000,10.000,0.000", File.ReadAllText(ProgramRun.ComsFile));
 
                 Use(run, "checkBoxTrack");
                 Assert.True(run.WaitFor(() => status.Text == "S", 5));
