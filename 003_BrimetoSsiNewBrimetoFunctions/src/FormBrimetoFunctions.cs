@@ -336,11 +336,12 @@ namespace Brimeto.Ssi.NewBrimetoFunctions {
         }
 
         /// <summary>
-        /// Marshals to the UI thread so the busy flag and the progress form are updated there. The
-        /// finally block runs even when EndSearch fails, so the progress dialog always closes.
+        /// Marshals to the UI thread while this dialog still has a window (after a cancel it has
+        /// none), so the busy flag and the progress form are updated there. The finally block runs
+        /// even when EndSearch fails, so the progress dialog always closes.
         /// </summary>
         private void OnSearchCompleted(IAsyncResult asyncResult) {
-            if (InvokeRequired) {
+            if (InvokeRequired && IsHandleCreated) {
                 Invoke(new AsyncCallback(OnSearchCompleted), asyncResult);
                 return;
             }
@@ -520,11 +521,12 @@ namespace Brimeto.Ssi.NewBrimetoFunctions {
 
         /// <summary>
         /// May be called from an instrument callback thread, so it re-invokes itself on the UI
-        /// thread. It closes the progress form only if it is still shown, and marks the result OK
-        /// so the waiting ShowProgressForm caller does not take it as a cancel.
+        /// thread while this dialog still has a window. It closes the progress form only if it is
+        /// still shown, and marks the result OK so the waiting ShowProgressForm caller does not
+        /// take it as a cancel.
         /// </summary>
         private void CloseProgressForm() {
-            if (InvokeRequired) {
+            if (InvokeRequired && IsHandleCreated) {
                 Invoke(new Action(CloseProgressForm));
             } else if (_progressForm.Visible) {
                 _progressForm.DialogResult = DialogResult.OK;

@@ -284,9 +284,10 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 {
                     run.Control<Button>("buttonInstrument").PerformClick();
                 }
-                run.WaitFor(() => false, 1);
+                Assert.True(run.WaitFor(() => run.Control<Button>("buttonInstrument").Enabled, 5));
                 Assert.Equal(messages, run.Messages.Count);
                 Assert.False(run.Control<Label>("labelLocked").Visible);
+                Measure(run);
             }
         }
 
