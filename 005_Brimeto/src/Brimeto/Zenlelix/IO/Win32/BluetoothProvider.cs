@@ -33,14 +33,16 @@ namespace Brimeto.Zenlelix.IO.Win32
                     object strDevName = resultAddrKey.GetValue("Name");
                     if (strDevName != null)
                     {
-                        // The registry "Name" value is read as raw bytes and decoded as ASCII; the
-                        // subkey name is uppercased so it can match the address found in
+                        // The registry "Name" value is read as raw bytes, UTF-8 with a trailing
+                        // null; the subkey name is uppercased so it can match the address found in
                         // PNPDeviceID.
-                        BluetoothDevice devInfoImpl = new BluetoothDevice(Encoding.ASCII.GetString((byte[])strDevName), strAddressKey.ToUpper());
+                        BluetoothDevice devInfoImpl = new BluetoothDevice(Encoding.UTF8.GetString((byte[])strDevName).TrimEnd('\0'), strAddressKey.ToUpper());
                         bDevices.Add(devInfoImpl);
                     }
+                    resultAddrKey.Close();
                 }
             }
+            resultKey.Close();
             return bDevices;
         }
 
@@ -70,7 +72,9 @@ namespace Brimeto.Zenlelix.IO.Win32
             // Matches an "&", exactly 12 word characters and "_", e.g. "&001122AABBCC_" gives
             // "001122AABBCC".
             Regex macRegex = new Regex("&\\w{12}_");
-            foreach (ManagementObject queryObj in searcher.Get())
+            using (searcher)
+            using (ManagementObjectCollection queryObjs = searcher.Get())
+            foreach (ManagementObject queryObj in queryObjs)
             {
                 string curPnpDeviceId = queryObj.GetPropertyValue("PNPDeviceID").ToString();
                 Match macMatch = macRegex.Match(curPnpDeviceId);                
@@ -110,7 +114,18 @@ namespace Brimeto.Zenlelix.IO.Win32
         {            
             // Runs on a pool thread so the registry and WMI lookups do not block the caller;
             // results arrive through OnDiscoverDevice from that thread.
-            ThreadPool.QueueUserWorkItem(o => Discover());
+            ThreadPool.QueueUserWorkItem(o =>
+            {
+                // An unhandled exception here, such as WMI being unavailable, would end the process.
+                try
+                {
+                    Discover();
+                }
+                catch (Exception e)
+                {
+                    Console.WriteLine("Bluetooth discovery failed. " + e);
+                }
+            });
         }        
 
         public new IBluetoothDevice GetDevice(IDeviceInfo info)

@@ -7,7 +7,8 @@ namespace Brimeto.Zenlelix.IO.Bluetooth.ListProviderWin32
 {
     /// <summary>
     /// Lists the paired Bluetooth devices that Windows keeps in the registry: one subkey per
-    /// device, named by its address, with the device name as ASCII bytes in its value "Name".
+    /// device, named by its address, with the device name as UTF-8 bytes and a trailing null in its
+    /// value "Name".
     /// </summary>
     internal class BluetoothListProvider : BluetoothListProviderBase
     {
@@ -21,10 +22,13 @@ namespace Brimeto.Zenlelix.IO.Bluetooth.ListProviderWin32
 
             foreach (string address in devicesKey.GetSubKeyNames())
             {
-                object name = devicesKey.OpenSubKey(address).GetValue("Name");
+                RegistryKey deviceKey = devicesKey.OpenSubKey(address);
+                object name = deviceKey.GetValue("Name");
+                deviceKey.Close();
                 if (name != null)
-                    devices.Add(new BluetoothInfo { Name = Encoding.ASCII.GetString((byte[])name), Address = address });
+                    devices.Add(new BluetoothInfo { Name = Encoding.UTF8.GetString((byte[])name).TrimEnd('\0'), Address = address });
             }
+            devicesKey.Close();
             return devices;
         }
     }
