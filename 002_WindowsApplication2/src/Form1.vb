@@ -294,6 +294,7 @@ Public Class Form1
                 sw.BaseStream.Write(oread, 0, count)
             Loop While (count > 0) ' Done when zero byres are retrived 
             sw.Close()
+            wrs.Close()
 
         Catch ex As Exception
             TimerKill.Enabled = False
@@ -385,8 +386,7 @@ Public Class Form1
         Dim sSaveFile As String
         sSaveFile = pelritoUtils.GetTempFolder() & "\" & sFile
 
-        myDownloadFileWithTimeout(sjpgURL, sSaveFile)
-        If Not File.Exists(sSaveFile) Then
+        If Not myDownloadFileWithTimeout(sjpgURL, sSaveFile) OrElse Not File.Exists(sSaveFile) Then
             'something went wrong
             Exit Sub
         End If
@@ -396,9 +396,11 @@ Public Class Form1
         Try
 
             ' first release the file (again sigh!(
-            Dim myFile As New System.IO.FileStream(sFile, FileMode.Open, FileAccess.Read)
+            ' the image reads from its copy in memory as long as it is shown, so that copy stays open
+            Dim myFile As New System.IO.MemoryStream(File.ReadAllBytes(sFile))
+            Dim oldImage As Image = picPreview.Image
             picPreview.Image = System.Drawing.Image.FromStream(myFile)
-            myFile.Close()
+            If oldImage IsNot Nothing Then oldImage.Dispose()
 
             picPreview.Refresh()
             _sLoadedImage = sFile
@@ -602,10 +604,10 @@ Public Class Form1
         If True Then
             Try
 
-                _sr.Read(oread, 0, 8)
+                ReadFully(_sr, oread, 8)
                 If (oread(1) = 1) Then
                     'data available
-                    _sr.Read(oread1, 0, 128)
+                    ReadFully(_sr, oread1, 128)
                     '  locate image data block size
                     Dim imagesize As Integer
                     imagesize = oread1(4) * (65536) + oread1(5) * (256) + oread1(6)
@@ -613,6 +615,7 @@ Public Class Form1
                     sw = New StreamWriter(sDisplayFile)
                     Do
                         read = _sr.Read(oreadimages, 0, imagesize)
+                        If read = 0 Then Throw New EndOfStreamException()
                         sw.BaseStream.Write(oreadimages, 0, read)
                         imagesize = imagesize - read
                     Loop While (imagesize > 0) ' Done when zero byres are retrieved 
@@ -624,6 +627,7 @@ Public Class Form1
                 End If
             Catch ex As Exception
                 Beep()
+                If sw IsNot Nothing Then sw.Close()
                 _sr.Close()
                 _sr.Dispose()
                 _sr = Nothing
@@ -633,6 +637,15 @@ Public Class Form1
             End Try
         End If
         TimerContinuous.Enabled = True
+    End Sub
+    'Stream.Read may give fewer bytes than asked for; this reads until count bytes are in, and fails if the stream ends first.
+    Private Shared Sub ReadFully(ByVal sr As Stream, ByVal buffer() As Byte, ByVal count As Integer)
+        Dim done As Integer = 0
+        Do While done < count
+            Dim read As Integer = sr.Read(buffer, done, count - done)
+            If read = 0 Then Throw New EndOfStreamException()
+            done = done + read
+        Loop
     End Sub
     Private Sub CameraZoom(ByVal sDirection As String)
         Dim jsonCommand As String = ""

@@ -85,14 +85,18 @@ Public Class Form1Tests
         Assert.Empty(_messages)
     End Sub
 
-    <Fact>
-    Public Sub LiveViewShowsFramesAndStopEndsThem()
+    'Also when each frame arrives in pieces of 100 bytes: misread headers would leave few frames that can be shown.
+    <Theory>
+    <InlineData(Integer.MaxValue)>
+    <InlineData(100)>
+    Public Sub LiveViewShowsFramesAndStopEndsThem(ByVal piece As Integer)
         Dim form = ShowForm1()
+        _camera.LiveViewPiece = piece
         Dim frames As New HashSet(Of Image)
         Click(form, "btnLive")
         Assert.True(WaitFor(Function()
                                 If Preview(form).Image IsNot Nothing Then frames.Add(Preview(form).Image)
-                                Return frames.Count >= 3
+                                Return frames.Count >= 10
                             End Function))
         Assert.Equal(640, Preview(form).Image.Width)
         Click(form, "brnStop")
@@ -100,6 +104,19 @@ Public Class Form1Tests
         Dim lastFrame As Image = Preview(form).Image
         pelritoUtils.pauseForSecs(1)
         Assert.Same(lastFrame, Preview(form).Image)
+        Assert.Empty(_messages)
+    End Sub
+
+    'Without a reply the live view would wait on the stream for ever; Take then answers again.
+    <Fact>
+    Public Sub LiveViewThatEndsInTheMiddleOfAFrameStops()
+        Dim form = ShowForm1()
+        _camera.LiveViewFrames = 2
+        Click(form, "btnLive")
+        pelritoUtils.pauseForSecs(2)
+        Assert.Equal(640, Preview(form).Image.Width)
+        Click(form, "Button1")
+        Assert.Equal(1024, Preview(form).Image.Width)
         Assert.Empty(_messages)
     End Sub
 
@@ -144,6 +161,22 @@ Public Class Form1Tests
         Click(form, "Button1")
         Assert.Equal({"Failed To Take Photo"}, _messages)
         Assert.Null(Preview(form).Image)
+    End Sub
+
+    'The camera hands out an address it does not serve; an older picture of that name is in the temp folder.
+    <Fact>
+    Public Sub PictureThatCannotBeRetrievedIsNotShownNorAccepted()
+        Dim form = ShowForm1()
+        Using old As New Bitmap(10, 10)
+            old.Save(Path.Combine(_tempFolder, "pict0001.JPG"), Imaging.ImageFormat.Jpeg)
+        End Using
+        _camera.PictureEnding = ".JPG?gone"
+        Click(form, "Button1")
+        Assert.Null(Preview(form).Image)
+        Click(form, "btnAccept")
+        Assert.StartsWith("Retrieve Failed:", _messages(0))
+        Assert.Equal("Last Image Not Found", _messages(1))
+        Assert.False(File.Exists(_preview))
     End Sub
 
     <Fact>

@@ -27,6 +27,12 @@ namespace WifiCamera
         /// <summary>Ending of the picture names that actTakePicture hands out.</summary>
         public string PictureEnding = ".JPG";
 
+        /// <summary>Bytes of live view sent at a time, so that a frame may arrive in pieces.</summary>
+        public int LiveViewPiece = int.MaxValue;
+
+        /// <summary>Live-view frames sent whole; the stream then ends halfway through the next one.</summary>
+        public int LiveViewFrames = int.MaxValue;
+
         public Camera(int port)
         {
             _root = "http://127.0.0.1:" + port + "/";
@@ -121,7 +127,7 @@ namespace WifiCamera
         /// <summary>
         /// Sends a frame every 100 ms until stopLiveview: an 8-byte common header (byte 1 is 1, the
         /// live-view image type), a 128-byte payload header whose bytes 4 to 6 give the JPEG's size,
-        /// then the JPEG.
+        /// then the JPEG. After LiveViewFrames frames it ends halfway through the next.
         /// </summary>
         private void StreamLiveView(Stream stream)
         {
@@ -140,8 +146,15 @@ namespace WifiCamera
                 var message = new MemoryStream();
                 message.Write(header, 0, header.Length);
                 message.Write(jpeg, 0, jpeg.Length);
-                stream.Write(message.ToArray(), 0, (int)message.Length);
-                stream.Flush();
+                int length = frame > LiveViewFrames ? (int)message.Length / 2 : (int)message.Length;
+                for (int sent = 0; sent < length; sent += LiveViewPiece)
+                {
+                    stream.Write(message.GetBuffer(), sent, Math.Min(LiveViewPiece, length - sent));
+                    stream.Flush();
+                    Thread.Sleep(1);
+                }
+                if (length < message.Length)
+                    return;
                 Thread.Sleep(100);
             }
         }
