@@ -200,9 +200,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions {
             // Create measurement
             var measurement = Measurement.FromObservationContainer(observations);
             // Check if we have to apply correction
-            if (_applyCorrection) {
-                // Unlike the single measurement path, this does not check HasSlopeDistance before
-                // correcting.
+            if (_applyCorrection && measurement.HasSlopeDistance) {
                 measurement.SlopeDistance = _correction.ApplyTo(measurement.SlopeDistance);
             }
 
@@ -284,8 +282,8 @@ namespace Brimeto.Ssi.NewBrimetoFunctions {
 
         /// <summary>
         /// Runs on the callback thread. An invalid measurement is still passed on with its
-        /// observations. Any other EndMeasure exception is not caught here, and in that case the
-        /// progress form stays open.
+        /// observations. Any other EndMeasure exception is reported, nothing is passed on, and the
+        /// progress form is closed.
         /// </summary>
         private void OnMeasurementCompleted(IAsyncResult asyncResult) {
             _instrumentStatus.SetBusy(false);
@@ -296,6 +294,11 @@ namespace Brimeto.Ssi.NewBrimetoFunctions {
             catch (InvalidMeasurementException ex) {
                 //measurement is invalid but measurement object is still there
                 observations = ex.Measurement;
+            }
+            catch (Exception ex) {
+                _errorHandler.HandleError(ex);
+                CloseProgressForm();
+                return;
             }
             // Create measurement
             var measurement = Measurement.FromObservationContainer(observations);

@@ -206,12 +206,11 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
                     {
                         Directory.CreateDirectory(logDir);
                     }
-                    var now = DateTime.Now.ToString("yyyyMMddHHmmdd");
+                    var now = DateTime.Now.ToString("yyyyMMddHHmmss");
                     var fn = string.Format("SsiNewBrimetoFunctions_{0}.log", now);
                     var path = Path.Combine(logDir, fn);
-                    // OpenOrCreate does not truncate, so a reopened name is overwritten from the
-                    // start.
-                    var file = File.Open(path, FileMode.OpenOrCreate);
+                    // A reopened name is appended to, so the earlier log is kept.
+                    var file = File.Open(path, FileMode.Append);
                     return new StreamWriter(file);
                 }
             }
@@ -390,6 +389,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
             string tempFile = "c:\\temp\\TS.txt";
             if (!System.IO.File.Exists(tempFile))
             {
+                Directory.CreateDirectory(Path.GetDirectoryName(tempFile));
                 StreamWriter sw = new StreamWriter(tempFile);
                 sw.WriteLine(text);
                 sw.Close();
@@ -464,8 +464,8 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
 
 
         /// <summary>
-        /// The loop repeats while _sensor is still null, for example after ImportDriver caught a
-        /// license or driver error. It exits only through a return or once a sensor is created.
+        /// Returns false when the driver load leaves no sensor, for example after ImportDriver
+        /// caught a license or driver error: loading the same driver again cannot mend that.
         /// </summary>
         private bool LoadTSdriver()
         {
@@ -502,6 +502,10 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
                 // The saved setup is restored after each driver load, so coordinates stay oriented
                 // without running a new free station.
                 RestoreSetupDetails();
+                if (_sensor == null)
+                {
+                    return false;
+                }
             } while (_sensor == null);
 
             return true;
@@ -518,6 +522,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
             if (_sensor == null)
             {
                 MessageBox.Show("no Sensor");
+                return;
             }
             Connect();
 
@@ -637,7 +642,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
         }
         private void btnTSConnect_Click(object sender, EventArgs e)
         {
-            Connect();
+            btnConnect_Click(sender, e);
         }
 
         private void richTextBoxLog_TextChanged(object sender, EventArgs e)
@@ -781,11 +786,17 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
 
 
         /// <summary>
-        /// Each press adds another handler, so pressing it twice handles every epoch twice.
+        /// The handler is removed before it is added, so pressing it twice still handles every
+        /// epoch once.
         /// </summary>
         private void btnStartTracking_Click(object sender, EventArgs e)
         {
+            if (_sensor == null)
+            {
+                return;
+            }
             ISsiPositioning positioning = _sensor.GetInterface<ISsiPositioning>();
+            positioning.NewPositioningObservations -= PositioningOnNewPositioningObservations;
             positioning.NewPositioningObservations += PositioningOnNewPositioningObservations;
             var settings = new PositioningSettings();
             positioning.StartPositioning(settings);
@@ -793,12 +804,20 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
 
         private void btnDisconnect_Click(object sender, EventArgs e)
         {
+            if (_sensor == null)
+            {
+                return;
+            }
             _bAutoReconnect = false;
             _sensor.Disconnect();
             WriteLog("GPS Disconnection Compelete");
         }
         private void btnTSdisconnect_Click(object sender, EventArgs e)
         {
+            if (_sensor == null)
+            {
+                return;
+            }
             _bAutoReconnect = false;
             _sensor.Disconnect();
             WriteLog("TS Disconnection Compelete");
@@ -885,7 +904,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
         }
         /// <summary>
         /// The button toggles. The first press loads the setup, resets both shots and stops
-        /// tracking. A second press returns to the TS panel.
+        /// tracking. A second press returns to the TS panel with the saved occupied station back.
         /// </summary>
         void StartFreeStation()
         {
@@ -917,6 +936,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
                 tracking.BeginStopTracking(StopTrackingCompleted);
                 return;
             }
+            RestoreSetupDetails();
             panelSetup.Visible = false;
             panelTS.Visible = true;
         }

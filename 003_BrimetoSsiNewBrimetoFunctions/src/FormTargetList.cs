@@ -69,11 +69,13 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
     }
 
     /// <summary>
-    /// May be called from the instrument callback thread, so it re-enters on the UI thread.
+    /// May be called from the instrument callback thread, so it re-enters on the UI thread while
+    /// the list has a window (once closed it has none, and the set-target call may still be
+    /// running). The other UI helpers below do the same.
     /// </summary>
     private void RefreshListView()
     {
-      if(InvokeRequired)
+      if(InvokeRequired && IsHandleCreated)
       {
         Invoke(new Action(RefreshListView));
         return;
@@ -110,7 +112,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
 
     private void SetStatus(string text)
     {
-      if( InvokeRequired)
+      if( InvokeRequired && IsHandleCreated)
       {
         Invoke(new Action<string>(SetStatus), text);
         return;
@@ -282,7 +284,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
     /// <returns>The selected target or <code>null</code> if no target is selected.</returns>
     private ITarget GetSelectedTargetOrNull()
     {
-      if ( InvokeRequired )
+      if ( InvokeRequired && IsHandleCreated )
       {
         return (ITarget)Invoke(new Func<ITarget>(GetSelectedTargetOrNull));
       }
@@ -302,7 +304,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
 
     private void SetToolStripEnabled(bool enable)
     {
-      if (InvokeRequired)
+      if (InvokeRequired && IsHandleCreated)
       {
         Invoke(new Action<bool>(SetToolStripEnabled), enable);
         return;

@@ -265,9 +265,9 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
         {
             // Face is checked before reading the angles, so both corners are recorded in first
             // face, the same face used for the run.
-            EnsureFirstFace();
             try
             {
+                EnsureFirstFace();
                 _upperLeft = _idleAngles.GetIdleAngles();
                 textBoxUpperLeftHA.Text = Units.Angles.Format(_upperLeft.HorizontalAngle);
                 textBoxUpperLeftVA.Text = Units.Angles.Format(_upperLeft.VerticalAngle);
@@ -280,9 +280,9 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
 
         private void ButtonCaptureLowerRightOnClick(object sender, EventArgs e)
         {
-            EnsureFirstFace();
             try
             {
+                EnsureFirstFace();
                 _lowerRight = _idleAngles.GetIdleAngles();
                 textBoxLowerRightHA.Text = Units.Angles.Format(_lowerRight.HorizontalAngle);
                 textBoxLowerRightVA.Text = Units.Angles.Format(_lowerRight.VerticalAngle);
@@ -307,7 +307,20 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
                 // The turn sequence runs on a pool thread so the UI stays responsive. The flag is
                 // set before the thread starts, so UpdateButtons below already sees the running
                 // state.
-                ThreadPool.QueueUserWorkItem(s=> DoStart());
+                ThreadPool.QueueUserWorkItem(s =>
+                {
+                    // A failure on the worker is reported and ends the run; unhandled, it would end
+                    // the program.
+                    try
+                    {
+                        DoStart();
+                    }
+                    catch (Exception exception)
+                    {
+                        _errorHandler.HandleError(exception);
+                        EndTrkWnd();
+                    }
+                });
                 _running = true;
             }
             UpdateButtons();

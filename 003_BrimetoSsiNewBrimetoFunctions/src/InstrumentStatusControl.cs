@@ -12,6 +12,8 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
         public event EventHandler ShowBrimetoFunctions;
         public event EventHandler ShowTargetList;
 
+        private bool _isConnected;
+
         public InstrumentStatusControl()
         {
             InitializeComponent();
@@ -51,6 +53,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
                 Invoke(new Action<bool>(SetConnected), isConnected);
                 return;
             }
+            _isConnected = isConnected;
             buttonInstrument.Enabled = isConnected;
             buttonTarget.Enabled = isConnected;
 
@@ -76,9 +79,10 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
                 Invoke(new Action<bool>(SetBusy), isBusy);
                 return;
             }
-            // Both buttons are blocked while the instrument is busy.
-            buttonInstrument.Enabled = !isBusy;
-            buttonTarget.Enabled = !isBusy;
+            // Both buttons are blocked while the instrument is busy, and stay blocked while it is
+            // not connected.
+            buttonInstrument.Enabled = !isBusy && _isConnected;
+            buttonTarget.Enabled = !isBusy && _isConnected;
         }
 
         public void SetLocked(bool isLocked)

@@ -54,8 +54,10 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
 
             try
             {
-                Process oProcess = Process.Start(oStart);
-                if (bWait == true) oProcess.WaitForExit();
+                using (Process oProcess = Process.Start(oStart))
+                {
+                    if (bWait == true) oProcess.WaitForExit();
+                }
              }
 
             catch

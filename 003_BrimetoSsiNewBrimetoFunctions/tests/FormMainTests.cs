@@ -34,6 +34,19 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
         }
 
         [Fact]
+        public void LogLineIsWrittenWhenItsTempFolderIsMissing()
+        {
+            using (var run = new ProgramRun())
+            {
+                Directory.Delete(Path.Combine("c:", "temp"));
+                run.Start("/TS");
+                run.Call("WriteLog", "Started");
+                Assert.EndsWith("Started\n", run.Log);
+                Assert.Matches("Started", File.ReadAllText(Path.Combine(Directory.GetCurrentDirectory(), "c:", "temp", "TS.txt")));
+            }
+        }
+
+        [Fact]
         public void ShowMeInstructionBringsTheWindowToTheFrontOnce()
         {
             using (var run = new ProgramRun())

@@ -19,7 +19,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
     /// is the program's home, with K-matic\temp and c:/temp made as the start command makes them.
     /// Start builds FormMain as Program.Main does. Message boxes close themselves: Messages keeps
     /// their text, and Answer picks the result (Yes by default, which closes an OK box too); it may
-    /// also change the form, e.g. clear lnkInstrument to leave LoadTSdriver's retry loop. Keep a
+    /// also change the form, e.g. clear lnkInstrument so that a driver load that repeats ends. Keep a
     /// test on one thread: the form, its timers and the closer live on the thread that made them.
     /// </summary>
     public sealed class ProgramRun : IDisposable

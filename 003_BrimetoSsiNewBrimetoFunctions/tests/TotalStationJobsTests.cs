@@ -20,8 +20,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
 
         /// <summary>
         /// Starts TS mode with the simulator chosen. LoadTSdriver meets the licence refusal; there
-        /// the stand-in driver's sensor is handed to FormMain where ImportDriver would have, which
-        /// ends its retry loop.
+        /// the stand-in driver's sensor is handed to FormMain where ImportDriver would have.
         /// </summary>
         private static MockTotalStation StartBehindTheLicence(ProgramRun run)
         {
@@ -138,6 +137,35 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
             return new[] { "lblHa", "lblVa", "lblSD" }.Select(name => run.Control<Label>(name).Text).ToArray();
         }
 
+        /// <summary>
+        /// Should the refused driver be loaded again, its second refusal clears the choice, which
+        /// ends the loading; should Connect go on without a sensor, its dialog is accepted.
+        /// </summary>
+        [Fact]
+        public void SimulatorRefusedByTheLicenceIsReportedOnceAndConnectAndDisconnectFindNoSensor()
+        {
+            using (var run = new ProgramRun())
+            using (Next("ConnectionSettingsDialog", dialog => dialog.DialogResult = DialogResult.OK))
+            {
+                File.WriteAllText(ProgramRun.File("K-TS.TXT"), "Mock");
+                run.Answer = text =>
+                {
+                    if (run.Messages.Count(message => message == text) > 1)
+                    {
+                        run.Control<LinkLabel>("lnkInstrument").Text = "";
+                    }
+                    return DialogResult.OK;
+                };
+                run.Start("/TS");
+                Assert.True(run.WaitFor(() => run.Control<Button>("btnTSConnect").Enabled, 5));
+                run.Control<Button>("btnTSConnect").PerformClick();
+                run.Control<Button>("btnTSdisconnect").PerformClick();
+                Assert.Equal(2, run.Messages.Count);
+                Assert.StartsWith("No valid ISV licence", run.Messages[0]);
+                Assert.Equal("no Sensor", run.Messages[1]);
+            }
+        }
+
         [Fact]
         public void ConnectDisconnectAndReconnectAfterADrop()
         {
@@ -187,6 +215,33 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 }, shown);
                 Assert.Contains("STD: HA: 0.0000°, VA: 90.0000°, SD: 100.000 m", run.Log);
                 Assert.Equal("$TPTS,1047.943,2087.758,51.500", File.ReadAllText(ProgramRun.ComsFile));
+            }
+        }
+
+        /// <summary>
+        /// The link is lost while the progress window waits; the reconnect offered is declined.
+        /// </summary>
+        [Fact]
+        public void MeasurementCutOffByALostLinkIsReportedAndTheInstrumentStaysUnavailable()
+        {
+            using (var run = new ProgramRun())
+            {
+                var station = Connect(run);
+                var closedByTheProgram = false;
+                using (Next("ConnectionSettingsDialog", dialog => dialog.DialogResult = DialogResult.Cancel))
+                using (Next("FormProgress", progress =>
+                {
+                    station.DropConnection();
+                    closedByTheProgram = run.WaitFor(() => progress.DialogResult == DialogResult.OK, 5);
+                    progress.DialogResult = DialogResult.OK;
+                }))
+                using (Next("FormBrimetoFunctions", functions => Find<Button>(functions, "buttonMeasure").PerformClick()))
+                {
+                    run.Control<Button>("buttonInstrument").PerformClick();
+                }
+                Assert.True(closedByTheProgram);
+                Assert.Equal("The link to the instrument is lost.", run.Messages.Last());
+                Assert.False(run.Control<Button>("buttonInstrument").Enabled || run.Control<Button>("buttonTarget").Enabled);
             }
         }
 
@@ -387,6 +442,40 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
         }
 
         [Fact]
+        public void TrackingWindowRunCutOffByALostLinkIsReportedAndEnds()
+        {
+            using (var run = new ProgramRun())
+            {
+                var station = Connect(run);
+                station.BeginSetTarget(station.CreateTarget(TargetType.DirectReflexTargetWithoutColouredPattern), null);
+                Assert.True(run.WaitFor(() => run.Control<Label>("labelDR").Visible, 5));
+                var ended = false;
+                using (Next("ConnectionSettingsDialog", dialog => dialog.DialogResult = DialogResult.Cancel))
+                using (Next("FormTrackingWindow", window =>
+                {
+                    var start = Find<Button>(window, "buttonStartStop");
+                    PointAt(station, 0.1, 1.4);
+                    Find<Button>(window, "buttonCaptureUpperLeft").PerformClick();
+                    PointAt(station, 0.4, 1.7);
+                    Find<Button>(window, "buttonCaptureLowerRight").PerformClick();
+                    start.PerformClick();
+                    station.DropConnection();
+                    ended = run.WaitFor(() => start.Text == "Start", 5);
+                    // A run that never ended would keep the window from closing.
+                    typeof(FormTrackingWindow).GetField("_running", Private).SetValue(window, false);
+                    window.Close();
+                }))
+                using (Next("FormBrimetoFunctions", functions => Find<Button>(functions, "buttonTrackingWindow").PerformClick()))
+                {
+                    run.Control<Button>("buttonInstrument").PerformClick();
+                }
+                Assert.True(ended);
+                Assert.Equal("The link to the instrument is lost.", run.Messages.Last());
+                Assert.Matches("Begin TRK WND\n(.*\n)*.*End TRK WND", run.Log.Replace(Environment.NewLine, "\n"));
+            }
+        }
+
+        [Fact]
         public void TrackingWindowCellsRunColumnByColumnAndWrapThroughZero()
         {
             var calculateAngles = typeof(FormMain).Assembly.GetType("Brimeto.Ssi.NewBrimetoFunctions.TrackingWindow").GetMethod("CalculateAngles");
@@ -415,6 +504,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                     run.Control<Button>("buttonTarget").PerformClick();
                 }
                 Assert.True(run.WaitFor(() => run.Control<Label>("labelDR").Visible, 5));
+                Assert.True(run.WaitFor(() => Find<StatusStrip>(TargetList(run), "statusStrip").Items[0].Text == "Setting target completed", 5));
 
                 var deleteActive = true;
                 using (Next("FormTargetList", list =>
@@ -473,6 +563,22 @@ namespace Brimeto.Ssi.NewBrimetoFunctions.Tests
                 run.Call("label8_Click", null, null);
                 Measure(run);
                 Assert.Equal(new[] { "1100.000", "2000.000", "51.500" }, Panel(run));
+            }
+        }
+
+        [Fact]
+        public void LeavingTheFreeStationSetupWithoutAcceptingKeepsTheOccupiedStation()
+        {
+            using (var run = new ProgramRun())
+            {
+                File.WriteAllText(ProgramRun.File("K-OccStn.TXT"), "STN9,1000.000,2000.000,50.000,1.500,0.500000");
+                File.WriteAllText(ProgramRun.File("temp/TotalStn Setup.TXT"),
+                    "{\"Stn1\":\"CP1 @ 1000.0 2100.0 50.0\",\"Ih1\":\"1.5\",\"Stn2\":\"CP2 @ 1100.0 2000.0 50.0\",\"Ih2\":\"1.5\",\"NewStn\":\"STN7\"}");
+                Connect(run).SlopeDistance = 100;
+                run.Control<Button>("btnPerformSetup").PerformClick();
+                run.Control<Button>("btnPerformSetup").PerformClick();
+                Measure(run);
+                Assert.Equal("$TPTS,1047.943,2087.758,51.500", File.ReadAllText(ProgramRun.ComsFile));
             }
         }
 

@@ -1,9 +1,10 @@
 // Stand-in for the SSI SDK's Mock total-station driver (a device driver, not to be had here): a
 // simulated robotic total station that points, turns, measures, tracks and searches from its own
 // state, with only what part 003 asks of it. Tests and tries set SlopeDistance, Temperature,
-// Pressure and BatteryState, and DropConnection loses the link.
+// Pressure and BatteryState, and DropConnection loses the link: measurements and turns then fail.
 using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Threading;
 using System.Threading.Tasks;
 using Brimeto.Ssi.Connection;
@@ -49,6 +50,7 @@ namespace Brimeto.Ssi.Driver.MockTotalStation
         private IJoystickTurn _turn;
         private SphericalAngles _angles;
         private volatile bool _searchCancelled;
+        private volatile bool _connected;
         private SynchronizationContext _context;
 
         public MockTotalStation()
@@ -252,6 +254,7 @@ namespace Brimeto.Ssi.Driver.MockTotalStation
         public void TurnTo(ITurnToParameter parameter)
         {
             Thread.Sleep(TickMilliseconds);
+            CheckLink();
             var angles = ((ITurnToParameterAngle)parameter).Angles;
             PointAt(angles.HorizontalAngle, angles.VerticalAngle);
         }
@@ -397,6 +400,7 @@ namespace Brimeto.Ssi.Driver.MockTotalStation
         private Observations Observe()
         {
             Thread.Sleep(OperationMilliseconds);
+            CheckLink();
             return new Observations(_angles, SlopeDistance);
         }
 
@@ -405,8 +409,17 @@ namespace Brimeto.Ssi.Driver.MockTotalStation
             _angles = new SphericalAngles((horizontalAngle % Tau + Tau) % Tau, (verticalAngle % Tau + Tau) % Tau);
         }
 
+        private void CheckLink()
+        {
+            if (!_connected)
+            {
+                throw new IOException("The link to the instrument is lost.");
+            }
+        }
+
         private void SetConnectionState(ConnectionState state)
         {
+            _connected = state == ConnectionState.Connected;
             Raise(ConnectionStateChanged, new ConnectionStateChangedEventArgs(state));
         }
 
