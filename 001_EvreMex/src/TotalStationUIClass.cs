@@ -58,13 +58,11 @@ namespace EvreMex
 
         private void Init()
         {
-            System.Runtime.InteropServices.ComTypes.IConnectionPoint pCP = null;
             // This GUID must match the event source interface named in ComSourceInterfaces on
             // TotalStationUIClass. Otherwise FindConnectionPoint finds no connection point for the
             // Update event.
             Guid g = new Guid("C4F598ED-E329-47A1-B370-F27C67B71787");
-            m_ConnectionPointContainer.FindConnectionPoint(ref g,out pCP);
-            m_ConnectionPoint = (System.Runtime.InteropServices.ComTypes.IConnectionPoint) pCP;
+            m_ConnectionPointContainer.FindConnectionPoint(ref g,out m_ConnectionPoint);
             // The list is created fresh on each Init. That is safe because Init runs only while
             // the connection point is null, which happens only before the first add or after the
             // last sink was removed.

@@ -39,15 +39,13 @@ namespace EvreMex
         /// </summary>
         private void Init()
         {
-            IConnectionPoint pOutCP = null;
             // Fixed IID of the outgoing event interface. The container must expose it. Otherwise
             // FindConnectionPoint returns a failure HRESULT, which the interop signature turns
             // into an exception, and the subscription fails before anything is recorded.
             Guid iidEvent = new Guid(new byte[] { 0xe5, 13, 0x34, 0x94, 0x7c, 0x7d, 0xf8, 0x49, 0xb3, 0xc1, 0xd8, 11, 0xde, 0x49, 0x19, 0x5c });
             // A null container is first used here, so it surfaces at the first subscription rather
             // than in the constructor.
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref iidEvent, out pOutCP);
-            this.m_ConnectionPoint = (IConnectionPoint)pOutCP;
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref iidEvent, out this.m_ConnectionPoint);
             // If FindConnectionPoint throws, this line is not reached and both fields remain null.
             // A later subscription then retries the lookup.
             this.m_aEventSinkHelpers = new ArrayList();
