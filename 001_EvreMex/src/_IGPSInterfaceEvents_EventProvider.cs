@@ -102,16 +102,16 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
                             // The null test skips sinks of other events. Delegate equality
                             // compares target and method, so a separately created delegate for the
                             // same method on the same object still matches.
-                            if ((helper2.m_DataUpdateDelegate != null) && helper2.m_DataUpdateDelegate.Equals(value))
+                            if ((sinkHelper.m_DataUpdateDelegate != null) && sinkHelper.m_DataUpdateDelegate.Equals(value))
                             {
                                 // Only the first match is removed, so a handler added twice stays
                                 // subscribed once.
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 // Example: with one DataUpdate sink and one Packet sink, count is
                                 // 2, and removing either one keeps the connection point. Removing
                                 // the other then sees count 1 and releases it.
@@ -165,13 +165,13 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
                             // Sinks created for other events leave this field null and are passed
                             // over.
-                            if ((helper2.m_SatsUpdateDelegate != null) && helper2.m_SatsUpdateDelegate.Equals(value))
+                            if ((sinkHelper.m_SatsUpdateDelegate != null) && sinkHelper.m_SatsUpdateDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -217,11 +217,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_RefStationUpdateDelegate != null) && helper2.m_RefStationUpdateDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_RefStationUpdateDelegate != null) && sinkHelper.m_RefStationUpdateDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     // Reached only when this removal empties the shared list,
@@ -268,11 +268,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_BatteryUpdateDelegate != null) && helper2.m_BatteryUpdateDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_BatteryUpdateDelegate != null) && sinkHelper.m_BatteryUpdateDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -318,13 +318,13 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_ModemResponseDelegate != null) && helper2.m_ModemResponseDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_ModemResponseDelegate != null) && sinkHelper.m_ModemResponseDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
                                 // Unadvise uses the cookie that was returned for this particular
                                 // sink.
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -369,11 +369,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_PacketDelegate != null) && helper2.m_PacketDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_PacketDelegate != null) && sinkHelper.m_PacketDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 // count was read before RemoveAt, so 1 here means the list is now
                                 // empty.
                                 if (count <= 1)
@@ -420,11 +420,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_NmeaOutputDelegate != null) && helper2.m_NmeaOutputDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_NmeaOutputDelegate != null) && sinkHelper.m_NmeaOutputDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -470,11 +470,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_DatumRTCMParametersUpdateDelegate != null) && helper2.m_DatumRTCMParametersUpdateDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_DatumRTCMParametersUpdateDelegate != null) && sinkHelper.m_DatumRTCMParametersUpdateDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -519,11 +519,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_DatumRTCMGridResidualsUpdateDelegate != null) && helper2.m_DatumRTCMGridResidualsUpdateDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_DatumRTCMGridResidualsUpdateDelegate != null) && sinkHelper.m_DatumRTCMGridResidualsUpdateDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -568,11 +568,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_NtripErrorDelegate != null) && helper2.m_NtripErrorDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_NtripErrorDelegate != null) && sinkHelper.m_NtripErrorDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -617,11 +617,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_GPSTiltDataUpdateDelegate != null) && helper2.m_GPSTiltDataUpdateDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_GPSTiltDataUpdateDelegate != null) && sinkHelper.m_GPSTiltDataUpdateDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -666,11 +666,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_GPSReceiverFileListUpdateDelegate != null) && helper2.m_GPSReceiverFileListUpdateDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_GPSReceiverFileListUpdateDelegate != null) && sinkHelper.m_GPSReceiverFileListUpdateDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -716,11 +716,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_GPSSessionListUpdateDelegate != null) && helper2.m_GPSSessionListUpdateDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_GPSSessionListUpdateDelegate != null) && sinkHelper.m_GPSSessionListUpdateDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -765,11 +765,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_GPSDataLoggingInfoUpdateDelegate != null) && helper2.m_GPSDataLoggingInfoUpdateDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_GPSDataLoggingInfoUpdateDelegate != null) && sinkHelper.m_GPSDataLoggingInfoUpdateDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -814,11 +814,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_GPSDataLoggingFileStreamDelegate != null) && helper2.m_GPSDataLoggingFileStreamDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_GPSDataLoggingFileStreamDelegate != null) && sinkHelper.m_GPSDataLoggingFileStreamDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -864,11 +864,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_GNSSConnectionUpdateDelegate != null) && helper2.m_GNSSConnectionUpdateDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_GNSSConnectionUpdateDelegate != null) && sinkHelper.m_GNSSConnectionUpdateDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
@@ -914,11 +914,11 @@ namespace EvreMex
                         int count = this.m_aEventSinkHelpers.Count;
                         for (int index = 0; index < count; index++)
                         {
-                            _IGPSInterfaceEvents_SinkHelper helper2 = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
-                            if ((helper2.m_NtripByteCountDelegate != null) && helper2.m_NtripByteCountDelegate.Equals(value))
+                            _IGPSInterfaceEvents_SinkHelper sinkHelper = (_IGPSInterfaceEvents_SinkHelper)this.m_aEventSinkHelpers[index];
+                            if ((sinkHelper.m_NtripByteCountDelegate != null) && sinkHelper.m_NtripByteCountDelegate.Equals(value))
                             {
                                 this.m_aEventSinkHelpers.RemoveAt(index);
-                                this.m_ConnectionPoint.Unadvise(helper2.m_dwCookie);
+                                this.m_ConnectionPoint.Unadvise(sinkHelper.m_dwCookie);
                                 if (count <= 1)
                                 {
                                     Marshal.ReleaseComObject(this.m_ConnectionPoint);
