@@ -30,13 +30,13 @@ namespace Brimeto.Zenlelix.IO.Win32
                 RegistryKey resultAddrKey = resultKey.OpenSubKey(strAddressKey);
                 if (resultAddrKey != null)
                 {
-                    object strDevName = resultAddrKey.GetValue("Name");
-                    if (strDevName != null)
+                    object devName = resultAddrKey.GetValue("Name");
+                    if (devName != null)
                     {
                         // The registry "Name" value is read as raw bytes, UTF-8 with a trailing
                         // null; the subkey name is uppercased so it can match the address found in
                         // PNPDeviceID.
-                        BluetoothDevice devInfoImpl = new BluetoothDevice(Encoding.UTF8.GetString((byte[])strDevName).TrimEnd('\0'), strAddressKey.ToUpper());
+                        BluetoothDevice devInfoImpl = new BluetoothDevice(Encoding.UTF8.GetString((byte[])devName).TrimEnd('\0'), strAddressKey.ToUpper());
                         bDevices.Add(devInfoImpl);
                     }
                     resultAddrKey.Close();
@@ -67,7 +67,7 @@ namespace Brimeto.Zenlelix.IO.Win32
             SelectQuery query = new SelectQuery("select DeviceID,PNPDeviceID from Win32_SerialPort where" + addressSubstring);
             ManagementObjectSearcher searcher = new ManagementObjectSearcher(query);
             List<IBluetoothDevice> result = new List<IBluetoothDevice>();
-            Dictionary<string, string> wmiPnpRresults = new Dictionary<string, string>();
+            Dictionary<string, string> wmiPnpResults = new Dictionary<string, string>();
             
             // Matches an "&", exactly 12 word characters and "_", e.g. "&001122AABBCC_" gives
             // "001122AABBCC".
@@ -83,15 +83,15 @@ namespace Brimeto.Zenlelix.IO.Win32
 
                 // A device with several serial ports keeps all of them, joined by ';', e.g.
                 // "COM3;COM4".
-                if (wmiPnpRresults.ContainsKey(mac))
-                    wmiPnpRresults[mac] += ";" + comPort;
+                if (wmiPnpResults.ContainsKey(mac))
+                    wmiPnpResults[mac] += ";" + comPort;
                 else
-                    wmiPnpRresults.Add(mac, comPort);
+                    wmiPnpResults.Add(mac, comPort);
             }
             
             // Drops devices with no serial port; the removal changes the caller's list in place.
-            list.RemoveAll(x => !wmiPnpRresults.ContainsKey(x.Address));
-            foreach (BluetoothDevice bluetoothInfoImpl in list.Cast<BluetoothDevice>().Where(bluetoothInfoImpl => wmiPnpRresults.ContainsKey(bluetoothInfoImpl.Address)))
+            list.RemoveAll(x => !wmiPnpResults.ContainsKey(x.Address));
+            foreach (BluetoothDevice bluetoothInfoImpl in list.Cast<BluetoothDevice>().Where(bluetoothInfoImpl => wmiPnpResults.ContainsKey(bluetoothInfoImpl.Address)))
             {
             }
         }
