@@ -66,7 +66,6 @@ namespace Brimeto.Zenlelix.IO.Win32
 
             SelectQuery query = new SelectQuery("select DeviceID,PNPDeviceID from Win32_SerialPort where" + addressSubstring);
             ManagementObjectSearcher searcher = new ManagementObjectSearcher(query);
-            List<IBluetoothDevice> result = new List<IBluetoothDevice>();
             Dictionary<string, string> wmiPnpResults = new Dictionary<string, string>();
             
             // Matches an "&", exactly 12 word characters and "_", e.g. "&001122AABBCC_" gives
