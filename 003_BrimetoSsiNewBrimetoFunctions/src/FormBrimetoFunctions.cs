@@ -142,17 +142,17 @@ namespace Brimeto.Ssi.NewBrimetoFunctions {
             // Any of these interfaces may come back null when the instrument lacks the feature.
             // AdjustVisibility hides the matching control in that case, so the click handlers
             // assume their interface is present.
-            _measurement = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiMeasurement>(InterfaceTypeTotalStation.Measurement);
-            _search = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiSearch>(InterfaceTypeTotalStation.Search);
-            _tracking = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiTracking>(InterfaceTypeTotalStation.Tracking);
-            _servo = ((ISsiInterfaceProvider) sensor).GetInterface<ISsiServo>(Brimeto.Ssi.Interfaces.InterfaceType.Servo );
-            _face = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiFace>(InterfaceTypeTotalStation.Face);
-            _joystick = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiJoystick>(Brimeto.Ssi.Interfaces.InterfaceType.Joystick);
-            _trackLight = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiTrackLight>(InterfaceTypeTotalStation.TrackLight);
-            _pressure = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiPressure>(Brimeto.Ssi.Interfaces.InterfaceType.Pressure);
-            _temperature = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiTemperature>(Brimeto.Ssi.Interfaces.InterfaceType.Temperature);
-            _ppmCorrectionParameter = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiPpmCorrectionParameter>(Brimeto.Ssi.Interfaces.InterfaceType.PpmCorrectionParameter);
-            _idleAngles = ((ISsiInterfaceProvider) sensor).GetInterface<ISsiIdleAngles>(InterfaceTypeTotalStation.IdleAngles);
+            _measurement = sensor.GetInterface<ISsiMeasurement>(InterfaceTypeTotalStation.Measurement);
+            _search = sensor.GetInterface<ISsiSearch>(InterfaceTypeTotalStation.Search);
+            _tracking = sensor.GetInterface<ISsiTracking>(InterfaceTypeTotalStation.Tracking);
+            _servo = sensor.GetInterface<ISsiServo>(Brimeto.Ssi.Interfaces.InterfaceType.Servo );
+            _face = sensor.GetInterface<ISsiFace>(InterfaceTypeTotalStation.Face);
+            _joystick = sensor.GetInterface<ISsiJoystick>(Brimeto.Ssi.Interfaces.InterfaceType.Joystick);
+            _trackLight = sensor.GetInterface<ISsiTrackLight>(InterfaceTypeTotalStation.TrackLight);
+            _pressure = sensor.GetInterface<ISsiPressure>(Brimeto.Ssi.Interfaces.InterfaceType.Pressure);
+            _temperature = sensor.GetInterface<ISsiTemperature>(Brimeto.Ssi.Interfaces.InterfaceType.Temperature);
+            _ppmCorrectionParameter = sensor.GetInterface<ISsiPpmCorrectionParameter>(Brimeto.Ssi.Interfaces.InterfaceType.PpmCorrectionParameter);
+            _idleAngles = sensor.GetInterface<ISsiIdleAngles>(InterfaceTypeTotalStation.IdleAngles);
             
             // Tracking observations arrive through this event only after it has been subscribed,
             // so this must happen before tracking can be started.
@@ -162,10 +162,10 @@ namespace Brimeto.Ssi.NewBrimetoFunctions {
 
             // Unlike the optional interfaces, targets and power are used without a null check, so
             // the sensor must provide both.
-            var targets = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiTargets>(InterfaceTypeTotalStation.Target);
+            var targets = sensor.GetInterface<ISsiTargets>(InterfaceTypeTotalStation.Target);
             targets.TargetChanged += TargetsOnTargetChanged;
 
-            _power = ((ISsiInterfaceProvider)sensor).GetInterface<ISsiPower>(Brimeto.Ssi.Interfaces.InterfaceType.Power);
+            _power = sensor.GetInterface<ISsiPower>(Brimeto.Ssi.Interfaces.InterfaceType.Power);
             _power.CurrentPowerSourceChanged += CurrentPowerOnCurrentPowerSourceChanged;
 
             // Sets the initial power status. Later updates come only from the change event.
