@@ -24,29 +24,29 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
         {
             // Holds the horizontal span. When start is past end the window wraps through zero,
             // e.g. start 6.0 and end 0.2 give 0.2 + 6.283 - 6.0 = 0.483.
-            double numHorizontalRows;
+            double horizontalSpan;
             if(start.HorizontalAngle > end.HorizontalAngle)
             {
-                numHorizontalRows = Math.Abs(start.HorizontalAngle - (end.HorizontalAngle + Tau));
+                horizontalSpan = Math.Abs(start.HorizontalAngle - (end.HorizontalAngle + Tau));
             }
             else
             {
-                numHorizontalRows = Math.Abs(start.HorizontalAngle - end.HorizontalAngle);
+                horizontalSpan = Math.Abs(start.HorizontalAngle - end.HorizontalAngle);
             }
-            double numVerticalColumns;
+            double verticalSpan;
             if (start.VerticalAngle > end.VerticalAngle)
             {
-                numVerticalColumns = Math.Abs(start.VerticalAngle - (end.VerticalAngle + Tau));
+                verticalSpan = Math.Abs(start.VerticalAngle - (end.VerticalAngle + Tau));
             }
             else
             {
-                numVerticalColumns = Math.Abs(start.VerticalAngle - end.VerticalAngle);
+                verticalSpan = Math.Abs(start.VerticalAngle - end.VerticalAngle);
             }
 
             // Rows round up so a partial strip is still covered: a span of 0.5 with a margin of
             // 0.2 gives 2 plus a remainder, so 3 rows. A zero vertical span gives an empty list.
-            int rows = (int)(numVerticalColumns / rowMargin);
-            if( numVerticalColumns % rowMargin > 0)
+            int rows = (int)(verticalSpan / rowMargin);
+            if( verticalSpan % rowMargin > 0)
             {
                 rows++;
             }
@@ -63,7 +63,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
                 bool isEven = ( (j % 2) == 0);
                 // Even rows sweep forward by the full span and odd rows sweep back, giving
                 // back-and-forth rows.
-                hAngle += isEven ? numHorizontalRows : -numHorizontalRows;
+                hAngle += isEven ? horizontalSpan : -horizontalSpan;
                 if (hAngle > Tau)
                 {
                     hAngle -= Tau;
@@ -91,34 +91,34 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
         public static List<SphericalAngles> CalculateAngles(SphericalAngles start, SphericalAngles end, double cellSize)
         { 
             List<SphericalAngles> turn = new List<SphericalAngles>();
-            double numHorizontalRows;
+            double horizontalSpan;
             if (start.HorizontalAngle > end.HorizontalAngle)
             {
-                numHorizontalRows = Math.Abs(start.HorizontalAngle - (end.HorizontalAngle + Tau));
+                horizontalSpan = Math.Abs(start.HorizontalAngle - (end.HorizontalAngle + Tau));
             }
             else
             {
-                numHorizontalRows = Math.Abs(start.HorizontalAngle - end.HorizontalAngle);
+                horizontalSpan = Math.Abs(start.HorizontalAngle - end.HorizontalAngle);
             }
-            double numVerticalColumns;
+            double verticalSpan;
             if (start.VerticalAngle > end.VerticalAngle)
             {
-                numVerticalColumns = Math.Abs(start.VerticalAngle - (end.VerticalAngle + Tau));
+                verticalSpan = Math.Abs(start.VerticalAngle - (end.VerticalAngle + Tau));
             }
             else
             {
-                numVerticalColumns = Math.Abs(start.VerticalAngle - end.VerticalAngle);
+                verticalSpan = Math.Abs(start.VerticalAngle - end.VerticalAngle);
             }
 
             // Each axis rounds up the same way. The list holds numCols * numRows angles, and a
             // zero span on either axis leaves it empty.
-            int numCols = (int)(numHorizontalRows / cellSize);
-            if (numHorizontalRows % cellSize > 0)
+            int numCols = (int)(horizontalSpan / cellSize);
+            if (horizontalSpan % cellSize > 0)
             {
                 numCols++;
             }
-            int numRows = (int)(numVerticalColumns / cellSize);
-            if (numVerticalColumns % cellSize > 0)
+            int numRows = (int)(verticalSpan / cellSize);
+            if (verticalSpan % cellSize > 0)
             {
                 numRows++;
             }
