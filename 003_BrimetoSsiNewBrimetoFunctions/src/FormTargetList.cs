@@ -171,13 +171,13 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
     {
       TargetType targetType;
 
-      using (var orientationTypeForm = new FormTargetType(_targetsInterface))
+      using (var targetTypeForm = new FormTargetType(_targetsInterface))
       {
-        if (orientationTypeForm.ShowDialog() != DialogResult.OK)
+        if (targetTypeForm.ShowDialog() != DialogResult.OK)
         {
           return;
         }
-        targetType = orientationTypeForm.SelectedTargetType;
+        targetType = targetTypeForm.SelectedTargetType;
       }
 
       ITarget target = _targetsInterface.CreateTarget(targetType);
