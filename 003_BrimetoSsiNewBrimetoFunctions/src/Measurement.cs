@@ -54,8 +54,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
             }
             if (angles != null)
             {
-                var a = angles.Angles;
-                return new Measurement(a.HorizontalAngle, angles.Angles.VerticalAngle);
+                return new Measurement(angles.Angles.HorizontalAngle, angles.Angles.VerticalAngle);
             }
             if (slopeDistance != null)
             {
