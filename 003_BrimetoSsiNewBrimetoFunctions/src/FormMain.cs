@@ -751,7 +751,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
 
 
                int iFix = 1;
-                string s1 = solutionType.SolutionType + " = " + dLat.ToString("0.00000000") + "," + dLng.ToString("0.00000000");
+                string sLogLine = solutionType.SolutionType + " = " + dLat.ToString("0.00000000") + "," + dLng.ToString("0.00000000");
 
                 if (solutionType.SolutionType == SolutionType.Autonomous)
                 {
@@ -771,7 +771,7 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
                 }
                        
                 CreateComsFile(iFix, satellites.NumberOfSatellites, gpsTime.GpsTime, dLat, dLng, coordinate.Coordinates.Height, dilution.HDOP, precision.HorizontalPrecision);
-                WriteLog(s1);
+                WriteLog(sLogLine);
                 myDisplayCoordinates(dLat, dLng, coordinate.Coordinates.Height);
                 _iTOCount = 0;
             }
@@ -857,8 +857,8 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
                 return false;
             }
             stn.sID = sStnDetails.Substring(0, i - 1);
-            string s1 = sStnDetails.Substring(i + 1).Trim();
-            string[] sBits = s1.Split(' ');
+            string sCoords = sStnDetails.Substring(i + 1).Trim();
+            string[] sBits = sCoords.Split(' ');
             if (sBits.Length < 3)
             {
                 return false;
@@ -1021,9 +1021,9 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
             {
                 panelSetup.Visible = false;
                 panelTS.Visible = true;
-                double b2 = pelritoUtils.GetBearing(newStn.X, newStn.Y, _Stn2.X, _Stn2.Y);
+                double dBrgStn2 = pelritoUtils.GetBearing(newStn.X, newStn.Y, _Stn2.X, _Stn2.Y);
                 _stnOcc = newStn;
-                _stnOcc.Ha = b2 - _Stn2.Ha;
+                _stnOcc.Ha = dBrgStn2 - _Stn2.Ha;
                 // The setup is saved, so RestoreSetupDetails brings the same orientation and
                 // coordinates back after a restart or a driver reload.
                 SaveSetupDetails(_stnOcc);
@@ -1048,8 +1048,8 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
         /// </summary>
         void RestartApp(string sArg)
         {
-            string s1 = Assembly.GetExecutingAssembly().Location;
-            pelritoUtils.StartNewApp(s1, sArg, false);
+            string sExePath = Assembly.GetExecutingAssembly().Location;
+            pelritoUtils.StartNewApp(sExePath, sArg, false);
             Close();
         }
         /// <summary>
@@ -1081,9 +1081,9 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
             {
                 return;
             }
-            string _sInstruction = File.ReadAllText(_sInstructionFile);
+            string sInstruction = File.ReadAllText(_sInstructionFile);
             pelritoUtils.DeleteFile(_sInstructionFile);
-            if (_sInstruction == "SHOWME")
+            if (sInstruction == "SHOWME")
             {
                 this.WindowState = FormWindowState.Normal;
                 TopMost = true;
@@ -1226,12 +1226,12 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
                 pelritoUtils.SetPrecisionSetting("VRS", sVRS);
                  
             }
-            string[] v1 = sVRS.Split(',');
-            ntrip.ServerAddress = v1[0];
-            ntrip.ServerPort = pelritoUtils.ToInt(v1[1]); 
-            ntrip.MountPoint = v1[2];
-            ntrip.User = v1[3];
-            ntrip.Password = v1[4];
+            string[] sVRSfields = sVRS.Split(',');
+            ntrip.ServerAddress = sVRSfields[0];
+            ntrip.ServerPort = pelritoUtils.ToInt(sVRSfields[1]); 
+            ntrip.MountPoint = sVRSfields[2];
+            ntrip.User = sVRSfields[3];
+            ntrip.Password = sVRSfields[4];
 
 
 
