@@ -210,12 +210,12 @@ namespace Brimeto.Ssi.NewBrimetoFunctions
             double wo = (o1 * S2.Sd + o2 * S1.Sd) / (S1.Sd + S2.Sd);
 
             // average points tilt
-            double e1 = S1.Z + S1.Ih;
-            double e2z = S2.Z + S2.Ih;
+            double h1 = S1.Z + S1.Ih;
+            double h2 = S2.Z + S2.Ih;
 
             double px = (S1.X + S2.X) / 2;
             double py = (S1.Y + S2.Y) / 2;
-            double pz = (e1 + e2z) / 2;
+            double pz = (h1 + h2) / 2;
 
             double esd = GetDist(px, py, sOcc.X, sOcc.Y);
             // esd is zero when the station falls on the midpoint of the targets, and the division
